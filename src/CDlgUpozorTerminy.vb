@@ -1,4 +1,4 @@
-Imports TeldalinLNG
+Imports KrobLNG
 Imports System.Data
 Imports System.Drawing
 Imports PracCest

@@ -24,6 +24,15 @@ Module Terminy
         If (Not Konfigurace.LoadLicence(True)) Then
             Exit Sub
         End If
+        Spust(fc_parametry)
+    End Sub
+
+    ''' <summary>The start past the licence check: settings, sign-in, then the reminders.</summary>
+    Sub Spust(ByVal fc_parametry() As String)
+        Dim fs_aplikace As String = ""
+        Dim fs_connect As String = ""
+        Dim fs_heslo As String = ""
+        Dim fs_user As String = ""
 
         If (Not Konfigurace.LoadConfig(False, False)) Then Exit Sub
 
