@@ -49,8 +49,11 @@ Public Class CDlgUpozorTerminy
                 Threading.Thread.Sleep(100)
                 Application.DoEvents()
             End While
+            ' Hiding the icon closes the balloon, and Mono then raises BalloonTipClosed: the result
+            ' is taken before that.
+            Dim ln_vysledek As DialogResult = mn_iconResult
             icnNotify.Visible = False
-            Return mn_iconResult
+            Return ln_vysledek
         Else
             If fl_info Then Return MessageBox.Show(fc_text, Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return MessageBox.Show(fc_text, Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -330,9 +333,9 @@ Public Class CDlgUpozorTerminy
                 mo_databaze.ExecuteSQL("DELETE FROM Upozorneni WHERE UpozorneniId=" & ln_id.ToString(), -1)
                 mo_databaze.CommitTrans()
                 mo_databaze.Close()
-                ' Removing the bound grid row also removes it from tblUpozor, and the count below
-                ' relies on that.
-                grdAuto.Rows.Remove(grdAuto.SelectedRows(0))
+                ' Deleting the bound row removes it from tblUpozor and so from the grid (Mono's grid
+                ' does not pass its own Rows.Remove on to the table), and the count below relies on that.
+                lo_radek.Delete()
             Catch ex As Exception
                 mo_databaze.RollbackTrans()
                 mo_databaze.Close()

@@ -1,6 +1,5 @@
 Imports System.Diagnostics
 Imports System.Reflection
-Imports Terminy
 
 ' Windows Forms and the settings file beside the program are shared: the tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -67,13 +66,15 @@ End Module
 ''' <summary>
 ''' Answers the windows that the code under test opens. A Forms timer on the test's thread looks at
 ''' the open forms while a modal loop runs: it notes each message box's text and closes it with the
-''' next answer (OK when none is queued), and hands the reminder dialog, once shown, to NaDialog
-''' before it closes it.
+''' next answer (OK when none is queued), notes each tray balloon as "icon: text" and clicks it,
+''' and hands the reminder dialog, once shown, to NaDialog before it closes it.
 ''' </summary>
 Friend Class Hlidac
     Implements IDisposable
     Public ReadOnly Zpravy As New List(Of String)
     Public ReadOnly Odpovedi As New Queue(Of DialogResult)
+    Public ReadOnly Balony As New List(Of String)
+    Private ReadOnly mo_kliknute As New List(Of Form)
     Public NaDialog As Action(Of CDlgUpozorTerminy)
     Public DialogOtevren As Boolean
     Private WithEvents mo_timer As New Timer()
@@ -86,8 +87,12 @@ Friend Class Hlidac
     Private Sub mo_timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mo_timer.Tick
         For Each lo_form As Form In New List(Of Form)(Application.OpenForms.OfType(Of Form)())
             If lo_form.GetType().Name = "MessageBoxForm" And lo_form.Visible Then
-                Zpravy.Add(CStr(lo_form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(lo_form)))
+                Zpravy.Add(CStr(Pole(lo_form, "msgbox_text")))
                 lo_form.DialogResult = If(Odpovedi.Count > 0, Odpovedi.Dequeue(), DialogResult.OK)
+            ElseIf lo_form.GetType().Name = "BalloonWindow" And lo_form.Visible And Not mo_kliknute.Contains(lo_form) Then
+                mo_kliknute.Add(lo_form)
+                Balony.Add(Pole(lo_form, "icon").ToString() & ": " & CStr(Pole(lo_form, "text")))
+                lo_form.GetType().GetMethod("HandleMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lo_form, New Object() {lo_form, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
             ElseIf TypeOf lo_form Is CDlgUpozorTerminy And lo_form.Visible And lo_form.Modal Then
                 DialogOtevren = True
                 If NaDialog IsNot Nothing Then NaDialog(CType(lo_form, CDlgUpozorTerminy))
@@ -95,6 +100,11 @@ Friend Class Hlidac
             End If
         Next
     End Sub
+
+    ''' <summary>A private field of Mono's message box or balloon window.</summary>
+    Private Shared Function Pole(ByVal fo_form As Form, ByVal fs_pole As String) As Object
+        Return fo_form.GetType().GetField(fs_pole, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fo_form)
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mo_timer.Dispose()

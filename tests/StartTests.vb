@@ -1,13 +1,14 @@
 ''' <summary>The start: the licence check in Sub Main, then the sign-in and the silent start past it.</summary>
 Public Class StartTests
-    ''' <summary>User jan (password tajne) with vehicle Octavia: one reminder due, one not yet.</summary>
+    ''' <summary>User jan (password tajne) with vehicle Octavia: one reminder due, two not yet.</summary>
     Private Const DATA As String =
         "INSERT INTO Employees VALUES (1, 'Jan Novak');" &
         "INSERT INTO Users (UserId, EmployeeId, Name, Password, Rights, Rights3) VALUES (1, 1, 'jan', 'tajne', '1', '1');" &
         "INSERT INTO Objects VALUES (1, 'Octavia', '', 0, 0, 0);" &
         "INSERT INTO Auta VALUES (1, 0);" &
         "INSERT INTO UsersAuta VALUES (1, 1, 1);" &
-        "INSERT INTO Upozorneni (UpozorneniId, ObjectId, Typ, Datum, Ikona, Popis) VALUES (1, 1, 1, '2020-01-01', 1, 'STK'), (2, 1, 1, '2999-01-01', 2, 'Pojisteni');"
+        "INSERT INTO Upozorneni (UpozorneniId, ObjectId, Typ, Datum, Ikona, Popis) VALUES (1, 1, 1, '2020-01-01', 1, 'STK'), (2, 1, 1, '2999-01-01', 2, 'Pojisteni');" &
+        "INSERT INTO Upozorneni (UpozorneniId, ObjectId, Typ, Datum, Km, Ikona, Popis) VALUES (3, 1, 2, '2020-01-01', 100, 3, 'Olej');"
 
     Private Shared ReadOnly PRIHLASENI As String() = {"/CONNECT=Terminy", "/USER=jan", "/PASSWORD=tajne"}
 
@@ -91,6 +92,26 @@ Public Class StartTests
             Assert.False(lo_hlidac.DialogOtevren)
         End Using
         Assert.Equal(0, Hodnota(Otevri(), "SELECT COUNT(*) FROM Upozorneni WHERE Testovano IS NULL"))
+    End Sub
+
+    ''' <summary>A click on the balloon opens the dialog; a refusal shows as an error balloon.</summary>
+    <Fact>
+    Public Sub SilentStart_ShowsBalloons_AClickOpensTheDialog()
+        Nastaveni("UpozorAuto=1", "UpozorDatabaze=Terminy", "UpozorUser=jan", "UpozorHeslo=tajne")
+        NovaDatabaze(DATA)
+        Using lo_hlidac As New Hlidac()
+            Spust(New String() {"/SILENT"})
+            Assert.Equal(New String() {"Info: Vypršel termín některých upozornění!" & Environment.NewLine & Environment.NewLine & "Klikněte zde..."}, lo_hlidac.Balony)
+            Assert.True(lo_hlidac.DialogOtevren)
+        End Using
+        Using lo_hlidac As New Hlidac()
+            Spust(New String() {"/SILENT", "/CONNECT=Terminy", "/USER=nikdo"})
+            Assert.Empty(lo_hlidac.Zpravy)
+            Assert.Single(lo_hlidac.Balony)
+            Assert.StartsWith("Error: ", lo_hlidac.Balony(0))
+            Assert.Contains("Neznámé jméno uživatele.", lo_hlidac.Balony(0))
+            Assert.False(lo_hlidac.DialogOtevren)
+        End Using
     End Sub
 
     <Fact>
