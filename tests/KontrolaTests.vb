@@ -11,16 +11,22 @@ Public Class KontrolaTests
         Return Enumerable.Range(1, 3).Select(Function(fn_id) Hodnota(fo_databaze, "SELECT Aktivni FROM Upozorneni WHERE UpozorneniId=" & fn_id)).ToArray()
     End Function
 
-    <Fact>
-    Public Sub Check_MarksDateAndKmReminders()
+    ''' <summary>The database made with fs_data, after the daily check through a dialog.</summary>
+    Private Shared Function PoKontrole(ByVal fs_data As String) As PracCest.CDatabaze
         Nastaveni()
-        NovaDatabaze(AUTA &
-            "INSERT INTO Upozorneni (UpozorneniId, ObjectId, Typ, Datum, Km, Aktivni) VALUES (1, 1, 1, '2020-01-01', NULL, 0), (2, 1, 1, '2999-01-01', NULL, 1), (3, 1, 2, '2020-01-01', 100, 0), (4, 2, 2, '2020-01-01', 100, 1);" &
-            "INSERT INTO Jizdy VALUES (1, '2020-02-01 08:00:00', 150, NULL);")
+        NovaDatabaze(AUTA & fs_data)
         Dim lo_databaze As PracCest.CDatabaze = Otevri()
         Using lo_dialog As CDlgUpozorTerminy = Dialog(lo_databaze, "1")
             lo_dialog.ZjistiAktivniTerminy(False)
         End Using
+        Return lo_databaze
+    End Function
+
+    <Fact>
+    Public Sub Check_MarksDateAndKmReminders()
+        Dim lo_databaze As PracCest.CDatabaze = PoKontrole(
+            "INSERT INTO Upozorneni (UpozorneniId, ObjectId, Typ, Datum, Km, Aktivni) VALUES (1, 1, 1, '2020-01-01', NULL, 0), (2, 1, 1, '2999-01-01', NULL, 1), (3, 1, 2, '2020-01-01', 100, 0), (4, 2, 2, '2020-01-01', 100, 1);" &
+            "INSERT INTO Jizdy VALUES (1, '2020-02-01 08:00:00', 150, NULL);")
         Assert.Equal(New Integer() {1, 0, 1}, Aktivni(lo_databaze))
         ' Vehicle 2 has no rides.
         Assert.Equal(0, Hodnota(lo_databaze, "SELECT Aktivni FROM Upozorneni WHERE UpozorneniId=4"))
@@ -33,15 +39,10 @@ Public Class KontrolaTests
     ''' </summary>
     <Fact>
     Public Sub KmReminders_FireOnlyOverTheLimit_ExtendedNormsAddDistance2()
-        Nastaveni()
-        NovaDatabaze(AUTA &
+        Dim lo_databaze As PracCest.CDatabaze = PoKontrole(
             "INSERT INTO Upozorneni (UpozorneniId, ObjectId, Typ, Datum, Km) VALUES (1, 1, 2, '2026-06-01', 100), (2, 1, 2, '2026-06-01', 99), (3, 2, 2, '2026-06-01', 100);" &
             "INSERT INTO Jizdy VALUES (1, '2026-05-01 08:00:00', 500, NULL), (1, '2026-06-02 08:00:00', 60, NULL), (1, '2026-06-03 08:00:00', 40, 30)," &
             " (2, '2026-06-02 08:00:00', 60, NULL), (2, '2026-06-03 08:00:00', NULL, 41);")
-        Dim lo_databaze As PracCest.CDatabaze = Otevri()
-        Using lo_dialog As CDlgUpozorTerminy = Dialog(lo_databaze, "1")
-            lo_dialog.ZjistiAktivniTerminy(False)
-        End Using
         Assert.Equal(New Integer() {0, 1, 1}, Aktivni(lo_databaze))
     End Sub
 
