@@ -333,8 +333,8 @@ Public Class CDlgUpozorTerminy
                 mo_databaze.ExecuteSQL("DELETE FROM Upozorneni WHERE UpozorneniId=" & ln_id.ToString(), -1)
                 mo_databaze.CommitTrans()
                 mo_databaze.Close()
-                ' Deleting the bound row removes it from tblUpozor and so from the grid (Mono's grid
-                ' does not pass its own Rows.Remove on to the table), and the count below relies on that.
+                ' Deleting the bound row removes it from tblUpozor and so from the grid, and the count
+                ' below relies on that.
                 lo_radek.Delete()
             Catch ex As Exception
                 mo_databaze.RollbackTrans()
