@@ -177,6 +177,7 @@ Module Terminy
                 Databaze.LogUser.SetEmployeeName(Databaze)
             End If
         Catch ex As Exception
+            lb_ok = False
             PracCest.PracCest.ShowException(Lang.Text(5473, "Při ověřování přihlášení uživatele došlo k chybě:"), ex)
         Finally
             Databaze.Close()

@@ -70,6 +70,8 @@ Public Class StartTests
         Odmitne(New String() {"/CONNECT=Terminy", "/USER=drive"}, "Uživatel má povoleno přihlášení pouze do " & ld_vcera.ToString("d/M/yyyy"))
         NovaDatabaze(DATA & "PRAGMA user_version = 0;")
         Odmitne(PRIHLASENI, "Databáze ""Terminy"" vyžaduje aktualizaci.")
+        NovaDatabaze(DATA & "UPDATE Users SET ValidFrom='zitra' WHERE UserId=1;")
+        Odmitne(PRIHLASENI, "Při ověřování přihlášení uživatele došlo k chybě:")
     End Sub
 
     Private Shared Sub Odmitne(ByVal fa_parametry As String(), ByVal fs_duvod As String)
