@@ -116,14 +116,14 @@ Public Class CDlgUpozorTerminy
                     mo_databaze.ExecuteSQL(mo_databaze.UpdateSQL("Typ=1 AND Datum>=" & mo_databaze.NowDateTime() & lc_podminka), -1)
                     If Not Silent Then .KonecAkce()
 
-                    Dim lo_auta As ArrayList
+                    Dim lo_ukoly As ArrayList
                     Dim lo_ukol As CUpozorKm
                     Dim ln_ujeto As Double
                     Dim lc_reader As IDataReader
                     ' Mileage reminders (Typ=2) are read in full and the reader is closed before
                     ' the per-reminder sums and updates run, so no reader stays open during them.
                     lc_reader = mo_databaze.CreateReader("SELECT Auta.RozsireneNormy,Upozorneni.* FROM Upozorneni,Auta WHERE Upozorneni.ObjectId=Auta.ObjectId AND Upozorneni.Typ=2" & lc_podminka, -1)
-                    lo_auta = New ArrayList()
+                    lo_ukoly = New ArrayList()
                     Try
                         While lc_reader.Read()
                             lo_ukol = New CUpozorKm
@@ -132,14 +132,14 @@ Public Class CDlgUpozorTerminy
                             lo_ukol.RozsireneNormy = mo_databaze.DataBool(lc_reader, "RozsireneNormy")
                             lo_ukol.Km = mo_databaze.DataInt(lc_reader, "Km")
                             lo_ukol.Datum = mo_databaze.DataDate(lc_reader, "Datum")
-                            lo_auta.Add(lo_ukol)
+                            lo_ukoly.Add(lo_ukol)
                         End While
                     Finally
                         lc_reader.Close()
                     End Try
 
-                    If Not Silent Then .ZacatekAkce(lo_auta.Count, Lang.Text(5448, "Upozornění s termínem určeným počtem kilometrů..."))
-                    For Each lo_ukol In lo_auta
+                    If Not Silent Then .ZacatekAkce(lo_ukoly.Count, Lang.Text(5448, "Upozornění s termínem určeným počtem kilometrů..."))
+                    For Each lo_ukol In lo_ukoly
                         If lo_ukol.RozsireneNormy Then
                             ' Each column is null-replaced before adding, so a trip with Distance
                             ' 120 and a null Distance2 still counts as 120 instead of dropping out
