@@ -22,7 +22,7 @@ Public Class CDlgUpozorTerminy
     ''' </summary>
     Public Sub NastavDatabazi(ByVal fo_databaze As CDatabaze, ByVal fn_userid As Integer)
         mo_databaze = fo_databaze
-        mn_userid = fn_userid
+        mn_userId = fn_userid
     End Sub
 
     ''' <summary>
