@@ -13,10 +13,6 @@ Module Terminy
 
         ' Čtení souboru s textovými hláškami
         Dim fo_ex As Exception
-        Dim fs_aplikace As String = ""
-        Dim fs_connect As String = ""
-        Dim fs_heslo As String = ""
-        Dim fs_user As String = ""
         fo_ex = Lang.LoadLngFile()
         If (fo_ex IsNot Nothing) Then PracCest.PracCest.ShowException("Error reading language file:", fo_ex)
 
