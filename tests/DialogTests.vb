@@ -1,6 +1,6 @@
 Imports System.Drawing
 
-''' <summary>The reminder dialog's jobs: the list, removing a reminder, printing.</summary>
+''' <summary>The reminder dialog: the list, removing a reminder, printing.</summary>
 Public Class DialogTests
     ''' <summary>
     ''' User 1 sees Octavia (full right), Fabia (disabled) and Avia (limited right), not Superb. Each
